@@ -366,6 +366,7 @@ Public Class Form1
         GeneratePlainText()
 
         Call CleanupTemporaryAudio()
+        Call RenameTranscriptFile(selectedFilePath)
 
         If CheckBox2.Checked = True Then
             Call OnWhisperCompleted()
