@@ -320,7 +320,9 @@ Public Class Form1
 
         AddHandler proc.Exited, Sub(sender, e)
                                     ' Exited arrives off the UI thread, so the finishing work is
-                                    ' marshalled back before it touches controls.
+                                    ' marshalled back before it touches controls. Exited can come
+                                    ' before the last output lines; WaitForExit waits for them.
+                                    proc.WaitForExit()
                                     Me.Invoke(Sub()
                                                   StopStatusAnimation()
 
