@@ -493,8 +493,9 @@ Public Class Form1
     End Sub
 
     Private Function FixSRTTime(input As String) As String           '==============================SRT生成用時間フォーマット整形
-        ' Only swaps the decimal point for a comma, e.g. "00:04.500" becomes "00:04,500". No hour
-        ' field or padding is added.
+        ' "00:04.500" gets the hour field through ToSRTTime and becomes "00:00:04,500"; a time that
+        ' already has hours only swaps the decimal point for a comma.
+        If input.Trim().Split(":"c).Length = 2 Then Return ToSRTTime(input.Trim())
         Return input.Trim().Replace("."c, ","c)
     End Function
 

@@ -65,12 +65,16 @@ Public Class Form1Tests
         Loop
         Dim stamped = form.txtResult.Lines.Where(Function(l) l.Contains("-->")).ToList()
         Assert.NotEmpty(stamped)
-        Assert.Matches("^\[\d\d:\d\d:\d\d\.\d{3} --> \d\d:\d\d:\d\d\.\d{3}\] \S", stamped(0))
-        Assert.Contains("1" & vbLf & stamped(0).Substring(1, 29).Replace("."c, ","c), form.txtSRTResult.Text.Replace(vbCr, ""))
-        Assert.StartsWith(stamped(0).Substring(32), form.txtPlainResult.Text)
+        ' The runner gives minutes and seconds under an hour; SRT needs the hour field.
+        Dim first = Regex.Match(stamped(0), "^\[(\d\d:\d\d)\.(\d{3}) --> (\d\d:\d\d)\.(\d{3})\] (\S.*)$")
+        Assert.True(first.Success, stamped(0))
+        Assert.Contains($"1{vbLf}00:{first.Groups(1)},{first.Groups(2)} --> 00:{first.Groups(3)},{first.Groups(4)}", form.txtSRTResult.Text.Replace(vbCr, ""))
+        Assert.StartsWith(first.Groups(5).Value, form.txtPlainResult.Text)
+        ' Every line the runner printed reaches the views, the last one included.
+        Assert.EndsWith(stamped.Last().Substring(stamped.Last().IndexOf("] ") + 2), form.txtSRTResult.Text)
         Assert.False(File.Exists(Path.Combine(Application.StartupPath, "mjoks.wav")))
         Dim transcript = Path.Combine(Path.GetDirectoryName(filePath), Path.GetFileNameWithoutExtension(filePath) & ".txt")
-        Assert.StartsWith(stamped(0).Substring(32), File.ReadAllText(transcript))
+        Assert.StartsWith(first.Groups(5).Value, File.ReadAllText(transcript))
     End Sub
 
     <Fact>
@@ -170,15 +174,15 @@ Public Class Form1Tests
         End Using
     End Sub
 
-    ' SRT numbers count only the lines that parse, times take a comma, and the plain view puts a
-    ' blank line after each line.
+    ' SRT numbers count only the lines that parse, times take the hour field and a comma, and the
+    ' plain view puts a blank line after each line.
     <Fact>
     Public Sub Views_FollowTheirRules()
         Using form = ShowForm()
-            form.txtResult.Text = String.Join(vbCrLf, "[00:00:01.000 --> 00:00:02.500] hello", "no stamp", "[00:00:03.000 --> 00:00:04.000] world")
+            form.txtResult.Text = String.Join(vbCrLf, "[00:01.000 --> 00:02.500] hello", "no stamp", "[01:00:03.000 --> 01:00:04.000] world")
             GetType(Form1).GetMethod("GenerateSRT", Flags).Invoke(form, Nothing)
             GetType(Form1).GetMethod("GeneratePlainText", Flags).Invoke(form, Nothing)
-            Assert.Equal({"", "1", "00:00:01,000 --> 00:00:02,500", "hello", "", "2", "00:00:03,000 --> 00:00:04,000", "world"}, form.txtSRTResult.Text.Replace(vbCr, "").Split(CChar(vbLf)))
+            Assert.Equal({"", "1", "00:00:01,000 --> 00:00:02,500", "hello", "", "2", "01:00:03,000 --> 01:00:04,000", "world"}, form.txtSRTResult.Text.Replace(vbCr, "").Split(CChar(vbLf)))
             Assert.Equal("hello" & vbLf & vbLf & "world" & vbLf, form.txtPlainResult.Text.Replace(vbCr, ""))
         End Using
     End Sub

@@ -1,7 +1,8 @@
 ' Stand-in for the outside Whisper runner, which is not here. Form1.StartWhisperProcess starts it
 ' as whisper_runner.exe "<wav>" <model>. It hands recognition to Debian's pocketsphinx
 ' (pocketsphinx_continuous with the pocketsphinx-en-us model, whatever model is named) and gives
-' what Form1 reads: a "[hh:mm:ss.fff --> hh:mm:ss.fff] text" line an utterance on stdout,
+' what Form1 reads: a "[mm:ss.fff --> mm:ss.fff] text" line an utterance on stdout (hours lead
+' only from an hour on),
 ' "NN%|bar| frames/total" progress on stderr, and output.txt beside the audio, each line of the
 ' transcript followed by a blank line.
 Module WhisperRunner
@@ -55,7 +56,7 @@ Module WhisperRunner
     End Function
 
     Private Function Stamp(seconds As Double) As String
-        Return TimeSpan.FromSeconds(seconds).ToString("hh\:mm\:ss\.fff")
+        Return TimeSpan.FromSeconds(seconds).ToString(If(seconds < 3600, "mm\:ss\.fff", "hh\:mm\:ss\.fff"))
     End Function
 
     Private Sub ShowProgress(frames As Long, totalFrames As Long)
