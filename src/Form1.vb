@@ -60,6 +60,7 @@ Public Class Form1
         probe.BeginOutputReadLine()
         ' Waiting on a pool thread keeps the UI thread free while ffprobe runs.
         Await Task.Run(Sub() probe.WaitForExit())
+        probe.Dispose()
         ' 長さが取得できなかった場合は 0 を返す
         tcs.TrySetResult(0)
         Return Await tcs.Task
@@ -116,7 +117,8 @@ Public Class Form1
             convertProc.StartInfo.UseShellExecute = False
             convertProc.Start()
             ' Waits for the conversion to finish so mjoks.wav is complete before Whisper opens it.
-            convertProc.WaitForExit()
+            Await Task.Run(Sub() convertProc.WaitForExit())
+            convertProc.Dispose()
         End If
 
         StartWhisperProcess(Path.Combine(Application.StartupPath, "mjoks.wav"))
@@ -264,6 +266,7 @@ Public Class Form1
         Dim modelName As String = cmbModel.SelectedItem.ToString()
         Dim saveTxt As Boolean = False
 
+        proc?.Dispose()
         proc = New Process()
         proc.StartInfo.FileName = "whisper_runner.exe"
         proc.StartInfo.Arguments = $"""{audioPath}"" {modelName}"
