@@ -2,9 +2,8 @@
 ' as whisper_runner.exe "<wav>" <model>. It hands recognition to Debian's pocketsphinx
 ' (pocketsphinx_continuous with the pocketsphinx-en-us model, whatever model is named) and gives
 ' what Form1 reads: a "[mm:ss.fff --> mm:ss.fff] text" line an utterance on stdout (hours lead
-' only from an hour on),
-' "NN%|bar| frames/total" progress on stderr, and output.txt beside the audio, each line of the
-' transcript followed by a blank line.
+' only from an hour on), "NN%|bar| frames/total" progress on stderr, and output.txt beside the
+' audio, each line of the transcript followed by a blank line.
 Module WhisperRunner
 
     Function Main(args As String()) As Integer
