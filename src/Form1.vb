@@ -186,7 +186,7 @@ Public Class Form1
             End If
         End Using
     End Sub
-    Private Sub TextBox1_DragEnter(sender As Object, e As DragEventArgs) Handles txtResult.DragEnter
+    Private Sub txtResult_DragEnter(sender As Object, e As DragEventArgs) Handles txtResult.DragEnter
         If e.Data.GetDataPresent(DataFormats.FileDrop) Then
             e.Effect = DragDropEffects.Copy
         Else
@@ -194,7 +194,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub TextBox1_DragDrop(sender As Object, e As DragEventArgs) Handles txtResult.DragDrop
+    Private Sub txtResult_DragDrop(sender As Object, e As DragEventArgs) Handles txtResult.DragDrop
         ' Only the first dropped file is kept.
         Dim files() As String = DirectCast(e.Data.GetData(DataFormats.FileDrop), String())
         If files.Length > 0 Then
