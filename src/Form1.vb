@@ -52,7 +52,7 @@ Public Class Form1
                                                      Dim value As Double = 0
                                                      ' Only the first line that parses wins, because
                                                      ' TrySetResult ignores later calls.
-                                                     If Double.TryParse(line, value) Then tcs.TrySetResult(Double.Parse(e.Data.Trim()))
+                                                     If Double.TryParse(line, value) Then tcs.TrySetResult(value)
                                                  End If
                                              End Sub
 
@@ -106,10 +106,9 @@ Public Class Form1
             Application.DoEvents()
             Await AudioDenoize(audioFilePath)
         Else
-            Dim inputPath As String = audioFilePath
             Dim outputPath As String = Path.Combine(Application.StartupPath, "mjoks.wav")
             ' -y overwrites the mjoks.wav left by an earlier run.
-            Dim args As String = $"-y -i ""{inputPath}"" -acodec pcm_s16le -ar 16000 -ac 1 ""{outputPath}"""
+            Dim args As String = $"-y -i ""{audioFilePath}"" -acodec pcm_s16le -ar 16000 -ac 1 ""{outputPath}"""
             Dim convertProc As New Process()
             convertProc.StartInfo.FileName = "ffmpeg"
             convertProc.StartInfo.Arguments = args
@@ -198,8 +197,7 @@ Public Class Form1
         ' Only the first dropped file is kept.
         Dim files() As String = DirectCast(e.Data.GetData(DataFormats.FileDrop), String())
         If files.Length > 0 Then
-            Dim droppedFile As String = files(0)
-            selectedFilePath = droppedFile
+            selectedFilePath = files(0)
             lblStatus.ForeColor = Color.Green
             lblStatus.Text = "【ファイル選択完了】文字起こし開始ボタンを押してください "
             Label2.Text = "文字起こしファイル：【" & Path.GetFileName(selectedFilePath) & "】"
@@ -264,7 +262,6 @@ Public Class Form1
         StartStatusAnimation()
 
         Dim modelName As String = cmbModel.SelectedItem.ToString()
-        Dim saveTxt As Boolean = False
 
         proc?.Dispose()
         proc = New Process()
